@@ -38,7 +38,7 @@ Public Class DeletedObjectsTests
     <Fact>
     Public Sub RestoreBringsFocusedObjectBackUnderItsLastKnownParent()
         Using main As frmMain = Shown()
-            Assert.Equal({"Restore Active Directory Object: Successfully restored CN=PC3,CN=Computers," & Domain}, Restore(main, "Computer Objects", "PC3"))
+            Assert.Equal("Restore Active Directory Object: Successfully restored CN=PC3,CN=Computers," & Domain, Restore(main, "Computer Objects", "PC3").Single())
             Assert.True(Exists("CN=PC3,CN=Computers," & Domain))
         End Using
     End Sub
@@ -53,8 +53,8 @@ Public Class DeletedObjectsTests
         Using main As frmMain = Shown()
             Assert.StartsWith("Restore Active Directory Object: There was a problem restoring " & userDN & " ", Restore(main, "User Objects", "salesuser").Single())
             Assert.False(Exists(userDN))
-            Assert.Equal({"Restore Active Directory Object: Successfully restored OU=Sales," & Domain}, Restore(main, "Organizational Unit", "Sales"))
-            Assert.Equal({"Restore Active Directory Object: Successfully restored " & userDN}, Restore(main, "User Objects", "salesuser"))
+            Assert.Equal("Restore Active Directory Object: Successfully restored OU=Sales," & Domain, Restore(main, "Organizational Unit", "Sales").Single())
+            Assert.Equal("Restore Active Directory Object: Successfully restored " & userDN, Restore(main, "User Objects", "salesuser").Single())
             Assert.True(Exists(userDN))
         End Using
     End Sub

@@ -15,17 +15,27 @@ Namespace System.DirectoryServices
     End Enum
 
     Friend Module Ldap
+        Private ReadOnly Bound As New Dictionary(Of String, LdapConnection)
+
         ' Port 389, simple bind. On Windows the logged-on domain user binds; here, where no name is
-        ' given, that user's name and password come from the environment.
+        ' given, that user's name and password come from the environment. One connection per server
+        ' and user is kept for the process, as ADSI keeps its own: Novell's Disconnect races with
+        ' the connection's reader thread (a NullReferenceException, or Mono aborting).
         Function Bind(host As String, user As String, password As String) As LdapConnection
             If String.IsNullOrEmpty(user) Then
                 user = Environment.GetEnvironmentVariable("NORREDEX_LDAP_USER")
                 password = Environment.GetEnvironmentVariable("NORREDEX_LDAP_PASSWORD")
             End If
-            Dim c As New LdapConnection()
-            c.Connect(host, 389)
-            c.Bind(3, user, password)
-            Return c
+            SyncLock Bound
+                Dim c As LdapConnection = Nothing
+                If Not Bound.TryGetValue(host & vbLf & user, c) Then
+                    c = New LdapConnection()
+                    c.Connect(host, 389)
+                    c.Bind(3, user, password)
+                    Bound(host & vbLf & user) = c
+                End If
+                Return c
+            End SyncLock
         End Function
 
         ' The entries found, all attributes; search references are passed over.
@@ -100,14 +110,7 @@ Namespace System.DirectoryServices
 
         Public ReadOnly Property Properties As ResultPropertyCollection
             Get
-                If props Is Nothing Then
-                    Dim c As LdapConnection = Connect()
-                    Try
-                        props = New ResultPropertyCollection(Find(c, Dn, SearchScope.Base, "(objectClass=*)")(0))
-                    Finally
-                        c.Disconnect()
-                    End Try
-                End If
+                If props Is Nothing Then props = New ResultPropertyCollection(Find(Connect(), Dn, SearchScope.Base, "(objectClass=*)")(0))
                 Return props
             End Get
         End Property
@@ -134,14 +137,9 @@ Namespace System.DirectoryServices
 
         Public Function FindAll() As SearchResultCollection
             Dim results As New SearchResultCollection()
-            Dim c As LdapConnection = SearchRoot.Connect()
-            Try
-                For Each e As LdapEntry In Find(c, SearchRoot.Dn, SearchScope, Filter, Tombstone)
-                    results.Add(New SearchResult(e, SearchRoot))
-                Next
-            Finally
-                c.Disconnect()
-            End Try
+            For Each e As LdapEntry In Find(SearchRoot.Connect(), SearchRoot.Dn, SearchScope, Filter, Tombstone)
+                results.Add(New SearchResult(e, SearchRoot))
+            Next
             Return results
         End Function
 

@@ -103,8 +103,8 @@ Namespace System.DirectoryServices.Protocols
             Return New ModifyResponse()
         End Function
 
+        ' The bound connection stays open for the next request (see Ldap.Bind).
         Public Sub Dispose() Implements IDisposable.Dispose
-            c?.Disconnect()
         End Sub
     End Class
 End Namespace

@@ -38,8 +38,9 @@ done
 
 BL="CN=2026-01-01T00:00:00-00:00{6A1B2C3D-0000-4000-8000-00000000000"
 {
-  for c in PC1 PC2 PC3 PRINTHOST; do
-    printf 'dn: CN=%s,CN=Computers,%s\nobjectClass: computer\nsAMAccountName: %s$\nuserAccountControl: 4096\n\n' $c $B $c
+  # PC3's name holds characters that an LDAP filter must escape.
+  for c in PC1 PC2 "PC3 (old)*" PRINTHOST; do
+    printf 'dn: CN=%s,CN=Computers,%s\nobjectClass: computer\nsAMAccountName: %s$\nuserAccountControl: 4096\n\n' "$c" $B "${c%% *}"
   done
   for u in jsmith mjones; do printf 'dn: CN=%s,CN=Users,%s\nobjectClass: user\nsAMAccountName: %s\n\n' $u $B $u; done
   for g in Accounting Marketing; do printf 'dn: CN=%s,CN=Users,%s\nobjectClass: group\nsAMAccountName: %s\n\n' $g $B $g; done
@@ -69,7 +70,7 @@ sAMAccountName: salesuser
 EOF
 } >"$D/seed.ldif"
 ldapadd "${A[@]}" -f "$D/seed.ldif" >/dev/null || die "seeding failed"
-ldapdelete "${A[@]}" CN={PC1,PC2,PC3},CN=Computers,$B CN={jsmith,mjones,Accounting,Marketing},CN=Users,$B \
+ldapdelete "${A[@]}" CN={PC1,PC2,"PC3 (old)*"},CN=Computers,$B CN={jsmith,mjones,Accounting,Marketing},CN=Users,$B \
   "CN=Printer1,CN=PRINTHOST,CN=Computers,$B" "${BL}1},CN=PRINTHOST,CN=Computers,$B" \
   "${BL}2},CN=PRINTHOST,CN=Computers,$B" "OU=Archive,$B" || die "deleting failed"
 # Tree delete: Sales and salesuser become tombstones together.

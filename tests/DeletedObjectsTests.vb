@@ -2,15 +2,15 @@
 ''' The directory jobs, against the domain that stubs/samba-domain.sh provisions and seeds.
 ''' </summary>
 Public Class DeletedObjectsTests
-    ' The seeded tombstones under each button. The restore tests bring back PC3, Sales and salesuser.
+    ' The seeded tombstones under each button. The restore tests bring back "PC3 (old)*", Sales and salesuser.
     Private Shared ReadOnly Seeded As New Dictionary(Of String, String()) From {
-        {"Computer Objects", {"PC1", "PC2", "PC3"}},
+        {"Computer Objects", {"PC1", "PC2", "PC3 (old)*"}},
         {"User Objects", {"jsmith", "mjones", "salesuser"}},
         {"Group Objects", {"Accounting", "Marketing"}},
         {"Organizational Unit", {"Archive", "Sales"}},
         {"Print Queue", {"Printer1"}},
         {"Full Volume Encryption Objects", {"2026-01-01T00:00:00-00:00{6A1B2C3D-0000-4000-8000-000000000001}", "2026-01-01T00:00:00-00:00{6A1B2C3D-0000-4000-8000-000000000002}"}}}
-    Private Shared ReadOnly Restored As String() = {"PC3", "Sales", "salesuser"}
+    Private Shared ReadOnly Restored As String() = {"PC3 (old)*", "Sales", "salesuser"}
     Private Const Domain As String = "DC=corp,DC=example"
 
     <Fact>
@@ -35,11 +35,12 @@ Public Class DeletedObjectsTests
         End Using
     End Sub
 
+    ''' <summary>The name is looked up with its filter characters escaped.</summary>
     <Fact>
     Public Sub RestoreBringsFocusedObjectBackUnderItsLastKnownParent()
         Using main As frmMain = Shown()
-            Assert.Equal("Restore Active Directory Object: Successfully restored CN=PC3,CN=Computers," & Domain, Restore(main, "Computer Objects", "PC3").Single())
-            Assert.True(Exists("CN=PC3,CN=Computers," & Domain))
+            Assert.Equal("Restore Active Directory Object: Successfully restored CN=PC3 (old)*,CN=Computers," & Domain, Restore(main, "Computer Objects", "PC3 (old)*").Single())
+            Assert.True(Exists("CN=PC3 (old)*,CN=Computers," & Domain))
         End Using
     End Sub
 

@@ -16,6 +16,7 @@ Namespace System.DirectoryServices
 
     Friend Module Ldap
         Private ReadOnly Bound As New Dictionary(Of String, LdapConnection)
+        Friend Const ShowDeletedOid As String = "1.2.840.113556.1.4.417"
 
         ' Port 389, simple bind. On Windows the logged-on domain user binds; here, where no name is
         ' given, that user's name and password come from the environment. One connection per server
@@ -41,7 +42,7 @@ Namespace System.DirectoryServices
         ' The entries found, all attributes; search references are passed over.
         Function Find(c As LdapConnection, base As String, scope As SearchScope, filter As String, Optional showDeleted As Boolean = False) As List(Of LdapEntry)
             Dim cons As New LdapSearchConstraints() With {.MaxResults = 0}
-            If showDeleted Then cons.setControls(New LdapControl("1.2.840.113556.1.4.417", True, Nothing))
+            If showDeleted Then cons.setControls(New LdapControl(ShowDeletedOid, True, Nothing))
             Dim res As LdapSearchResults = c.Search(base, scope, filter, Nothing, False, cons)
             Dim found As New List(Of LdapEntry)
             While res.hasMore()

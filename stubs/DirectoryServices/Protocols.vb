@@ -37,7 +37,7 @@ Namespace System.DirectoryServices.Protocols
         Inherits DirectoryControl
 
         Public Sub New()
-            MyBase.New("1.2.840.113556.1.4.417")
+            MyBase.New(Ldap.ShowDeletedOid)
         End Sub
     End Class
 

@@ -222,7 +222,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         Public Function GetFocusedRowCellValue(fieldName As String) As Object
             Dim r = GridControl.Grid.CurrentRow
-            Return If(r Is Nothing, Nothing, TypeDescriptor.GetProperties(r.Tag)(fieldName)?.GetValue(r.Tag))
+            Return If(r Is Nothing, Nothing, Columns(fieldName)?.Prop.GetValue(r.Tag))
         End Function
     End Class
 End Namespace

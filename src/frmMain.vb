@@ -113,12 +113,17 @@ Public Class frmMain
                 ' name.
                 If strName <> "Deleted Objects" Then
                     myArrayList_Report_Deleted.Add(New Report_Deleted(dsImage, strName, dtWhenCreated, dtWhenChanged, lastknownparent))
-                    ' The same growing list is handed over on every hit, so the grid rebinds to
-                    ' all rows found so far. nCurrent stays 0, so the percentage carries no
+                    ' A copy of the rows found so far is handed over on every hit, so the grid
+                    ' rebinds to all of them while this thread goes on adding to the list. It is
+                    ' reported through this query's own worker: the field may already hold the
+                    ' worker of a newer click. nCurrent stays 0, so the percentage carries no
                     ' meaning.
-                    ReportDeletedItemsWorker.ReportProgress(nCurrent, myArrayList_Report_Deleted)
+                    CType(sender, BackgroundWorker).ReportProgress(nCurrent, myArrayList_Report_Deleted.Clone())
                 End If
             Next
+            mySearchResultColl.Dispose()
+            mySearcher.SearchRoot.Dispose()
+            mySearcher.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -253,6 +258,9 @@ Public Class frmMain
                 If deletedObject.Properties.Contains("distinguishedName") Then
                     distinguishedName = deletedObject.Properties.Item("distinguishedName")(0).ToString
                 End If
+                obj.Dispose()
+                mySearcher.Dispose()
+                mESearcher.Dispose()
 
                 msDNDomain = String.Empty
                 ' This is the DNS domain of this machine, so the restore is sent to whatever

@@ -35,6 +35,30 @@ Public Class DeletedObjectsTests
         End Using
     End Sub
 
+    ''' <summary>A type clicked while another is still listing shows its own rows only, and the other query shows nothing.</summary>
+    <Fact>
+    Public Sub TypeClickedDuringAnotherQueryShowsOnlyItsOwnRows()
+        Using main As frmMain = Shown()
+            Dim names As New HashSet(Of String)
+            AddHandler main.gcReports.DataSourceChanged, Sub() names.UnionWith(CType(main.gcReports.DataSource, IEnumerable).Cast(Of Report_Deleted)().Select(Function(r) r.Name.Split(ChrW(10))(0)))
+            ' The directory stand-in's connection lock is held so that the users query waits at
+            ' the directory, as a long query would, until the second click.
+            Dim bound As Object = GetType(DirectoryServices.DirectoryEntry).Assembly.GetType("System.DirectoryServices.Ldap").GetField("Bound", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+            Threading.Monitor.Enter(bound)
+            Find(Of Button)(main, "User Objects").PerformClick()
+            Threading.Thread.Sleep(1000)
+            Find(Of Button)(main, "Computer Objects").PerformClick()
+            Threading.Monitor.Exit(bound)
+            Dim marquee As ProgressBar = Find(Of ProgressBar)(main)
+            WaitFor(Function() Not marquee.Visible)
+            Dim settled As Date = Now.AddSeconds(1)
+            WaitFor(Function() Now > settled)
+            Assert.Empty(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm"))
+            Assert.NotEmpty(names)
+            Assert.Subset(New HashSet(Of String)(Seeded("Computer Objects")), names)
+        End Using
+    End Sub
+
     ''' <summary>The name is looked up with its filter characters escaped.</summary>
     <Fact>
     Public Sub RestoreBringsFocusedObjectBackUnderItsLastKnownParent()

@@ -122,6 +122,7 @@ Namespace System.DirectoryServices
 
     ' PageSize and CacheResults are only kept: all results come from one search, without paging.
     Public Class DirectorySearcher
+        Inherits ComponentModel.Component
         Public Property SearchRoot As DirectoryEntry
         Public Property PageSize As Integer
         Public Property Tombstone As Boolean
@@ -152,6 +153,10 @@ Namespace System.DirectoryServices
 
     Public Class SearchResultCollection
         Inherits List(Of SearchResult)
+        Implements IDisposable
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class SearchResult

@@ -124,6 +124,7 @@ Public Class frmMain
             mySearchResultColl.Dispose()
             mySearcher.SearchRoot.Dispose()
             mySearcher.Dispose()
+            e.Result = myArrayList_Report_Deleted
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -149,6 +150,15 @@ Public Class frmMain
 
     Private Sub ReportDeletedItemsWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles ReportDeletedItemsWorker.RunWorkerCompleted
         Dim vColumn As DevExpress.XtraGrid.Columns.GridColumn
+        ' The whole list is bound once more at the end, so a query that found nothing also
+        ' replaces the rows of the query before.
+        gcReports.DataSource = e.Result
+        ' A first query that found nothing leaves the grid without columns: there is nothing to
+        ' format or sort.
+        If gvReports.Columns.Count = 0 Then
+            StatusBarMarquee.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
+            Return
+        End If
         For Each vColumn In gvReports.Columns
             vColumn.OptionsFilter.AutoFilterCondition = DevExpress.XtraGrid.Columns.AutoFilterCondition.Contains
         Next

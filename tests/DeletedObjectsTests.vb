@@ -2,7 +2,7 @@
 ''' The directory jobs, against the domain that stubs/samba-domain.sh provisions and seeds.
 ''' </summary>
 Public Class DeletedObjectsTests
-    ' The seeded tombstones under each button. The restore tests bring back "PC3 (old)*", Sales and salesuser.
+    ' The seeded tombstones under each button. The restore tests bring back "PC3 (old)*", Sales, salesuser and the groups.
     Private Shared ReadOnly Seeded As New Dictionary(Of String, String()) From {
         {"Computer Objects", {"PC1", "PC2", "PC3 (old)*"}},
         {"User Objects", {"jsmith", "mjones", "salesuser"}},
@@ -10,7 +10,7 @@ Public Class DeletedObjectsTests
         {"Organizational Unit", {"Archive", "Sales"}},
         {"Print Queue", {"Printer1"}},
         {"Full Volume Encryption Objects", {"2026-01-01T00:00:00-00:00{6A1B2C3D-0000-4000-8000-000000000001}", "2026-01-01T00:00:00-00:00{6A1B2C3D-0000-4000-8000-000000000002}"}}}
-    Private Shared ReadOnly Restored As String() = {"PC3 (old)*", "Sales", "salesuser"}
+    Private Shared ReadOnly Restored As String() = {"PC3 (old)*", "Sales", "salesuser", "Accounting", "Marketing"}
     Private Const Domain As String = "DC=corp,DC=example"
 
     <Fact>
@@ -30,7 +30,9 @@ Public Class DeletedObjectsTests
                 Assert.True(rows.Zip(rows.Skip(1), Function(a, b) a.WhenChanged >= b.WhenChanged).All(Function(ordered) ordered), type.Key)
                 Assert.Equal(rows.Count.ToString(), Find(Of Label)(main.gcReports).Text)
                 ' The dates show in the fixed pattern that the end of the query sets.
-                Assert.Matches("^\d\d.\d\d.\d{4} \d\d:\d\d ", CStr(Find(Of DataGridView)(main).Rows(0).Cells("WhenChanged").FormattedValue))
+                For Each shown As DataGridViewRow In Find(Of DataGridView)(main).Rows
+                    Assert.Matches("^\d\d.\d\d.\d{4} \d\d:\d\d ", CStr(shown.Cells("WhenChanged").FormattedValue))
+                Next
             Next
         End Using
     End Sub
@@ -81,6 +83,23 @@ Public Class DeletedObjectsTests
             Assert.Equal("Restore Active Directory Object: Successfully restored OU=Sales," & Domain, Restore(main, "Organizational Unit", "Sales").Single())
             Assert.Equal("Restore Active Directory Object: Successfully restored " & userDN, Restore(main, "User Objects", "salesuser").Single())
             Assert.True(Exists(userDN))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Once its tombstones are restored, Group Objects lists no rows: neither the rows of the query
+    ''' before nor, as the first query of a window, an error.
+    ''' </summary>
+    <Fact>
+    Public Sub QueryThatFindsNothingListsNoRows()
+        Using main As frmMain = Shown()
+            For Each name In Seeded("Group Objects")
+                Assert.Equal("Restore Active Directory Object: Successfully restored CN=" & name & ",CN=Users," & Domain, Restore(main, "Group Objects", name).Single())
+            Next
+            Assert.Empty(List(main, "Group Objects"))
+        End Using
+        Using main As frmMain = Shown()
+            Assert.Empty(List(main, "Group Objects"))
         End Using
     End Sub
 

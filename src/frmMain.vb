@@ -331,9 +331,7 @@ Public Class frmMain
 
                     ' Send the LDAP request to revive the deleted object.
                     Try
-                        Dim direoRev As ModifyResponse
-
-                        direoRev = restore.SendRequest(revive)
+                        restore.SendRequest(revive)
                         MsgBox("Successfully restored " & newDN, MsgBoxStyle.Information, "Restore Active Directory Object")
 
                     Catch doe As DirectoryOperationException

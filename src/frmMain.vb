@@ -277,13 +277,13 @@ Public Class frmMain
                 ' server that name resolves to.
                 _server = ipproperties.DomainName
                 ' When a DC is specified, we need to find the appropriate naming context first.
-                Dim root As DirectoryEntry = New DirectoryEntry(String.Format("LDAP://{0}RootDSE", IIf(_server IsNot Nothing, Convert.ToString(_server) & "/", String.Empty)))
+                Dim root As DirectoryEntry = New DirectoryEntry(String.Format("LDAP://{0}RootDSE", IIf(_server IsNot Nothing, _server & "/", String.Empty)))
                 Using (root)
                     ' The domain's naming context is read here because it is needed to rebuild a
                     ' parent DN whose own parent was deleted.
                     msDNDomain = root.Properties("defaultNamingContext")(0).ToString
                 End Using
-                _entry = New DirectoryEntry(String.Format("LDAP://{0}<WKGUID={1},{2}>", IIf(_server IsNot Nothing, Convert.ToString(_server) & "/", String.Empty), WK_TOMBSTONE, _defaultNC), Nothing, Nothing, AuthenticationTypes.Secure Or AuthenticationTypes.FastBind)
+                _entry = New DirectoryEntry(String.Format("LDAP://{0}<WKGUID={1},{2}>", IIf(_server IsNot Nothing, _server & "/", String.Empty), WK_TOMBSTONE, _defaultNC), Nothing, Nothing, AuthenticationTypes.Secure Or AuthenticationTypes.FastBind)
 
                 ' Create the restore object, that is the deleted object itself.
                 Dim restore As LdapConnection = New LdapConnection(New LdapDirectoryIdentifier(_server), CredentialCache.DefaultNetworkCredentials, AuthType.Negotiate)
@@ -300,17 +300,17 @@ Public Class frmMain
                     del.Operation = DirectoryAttributeOperation.Delete
 
                     ' By changing the "distinguishedName" attribute of the deleted object using a modification request.
-                    Dim suffix As String() = Split(distinguishedName.ToString, "\0ADEL:", -1, CompareMethod.Text)
+                    Dim suffix As String() = Split(distinguishedName, "\0ADEL:", -1, CompareMethod.Text)
                     Dim newParent As String
                     ' If the last parent was itself deleted, its DN also has the marker. Only the
                     ' part before the marker is kept, and the domain naming context is appended.
                     ' For "OU=Sales\0ADEL:<guid>,CN=Deleted Objects,DC=corp,DC=local" this gives
                     ' "OU=Sales,DC=corp,DC=local". Any levels between that OU and the domain root
                     ' are not kept.
-                    If lastknownparent.ToString.Contains("\0ADEL:") Then
-                        newParent = Split(lastknownparent.ToString, "\0ADEL:", -1, CompareMethod.Text)(0) & "," & Convert.ToString(msDNDomain)
+                    If lastknownparent.Contains("\0ADEL:") Then
+                        newParent = Split(lastknownparent, "\0ADEL:", -1, CompareMethod.Text)(0) & "," & msDNDomain
                     Else
-                        newParent = lastknownparent.ToString
+                        newParent = lastknownparent
                     End If
 
                     ' Example: "CN=PC1" and "OU=Sales,DC=corp,DC=local" give
@@ -324,7 +324,7 @@ Public Class frmMain
                     move.Add(newDN)
 
                     '' Commit the changes to AD with a modification request which contains both changes - reviving the object.
-                    Dim revive As New ModifyRequest(distinguishedName.ToString, New DirectoryAttributeModification() {del, move})
+                    Dim revive As New ModifyRequest(distinguishedName, New DirectoryAttributeModification() {del, move})
                     ' The target DN is a tombstone. Without this control the server does not
                     ' resolve deleted objects for the request.
                     revive.Controls.Add(New ShowDeletedControl())

@@ -240,8 +240,8 @@ Public Class frmMain
         ' An empty name means no row is focused, so nothing is sent.
         If (strName <> "") Then
             Try
-                Dim mESearcher As DirectoryEntry = New DirectoryEntry("")
-                Dim mySearcher As DirectorySearcher = New DirectorySearcher(mESearcher)
+                Dim mySearchRoot As DirectoryEntry = New DirectoryEntry("")
+                Dim mySearcher As DirectorySearcher = New DirectorySearcher(mySearchRoot)
                 mySearcher.PageSize = 1000
                 mySearcher.Tombstone = True
                 mySearcher.SearchScope = System.DirectoryServices.SearchScope.Subtree
@@ -270,7 +270,7 @@ Public Class frmMain
                 End If
                 obj.Dispose()
                 mySearcher.Dispose()
-                mESearcher.Dispose()
+                mySearchRoot.Dispose()
 
                 msDNDomain = String.Empty
                 ' This is the DNS domain of this machine, so the restore is sent to whatever

@@ -62,10 +62,6 @@ Namespace System.DirectoryServices.Protocols
     Public Class DirectoryResponse
     End Class
 
-    Public Class ModifyResponse
-        Inherits DirectoryResponse
-    End Class
-
     Public Class DirectoryOperationException
         Inherits Exception
 
@@ -100,7 +96,7 @@ Namespace System.DirectoryServices.Protocols
             Catch e As LdapException
                 Throw New DirectoryOperationException(e.LdapErrorMessage)
             End Try
-            Return New ModifyResponse()
+            Return New DirectoryResponse()
         End Function
 
         ' The bound connection stays open for the next request (see Ldap.Bind).
